@@ -14,6 +14,26 @@ Public Class clsWorker
     Private oDllCaller() As clsDllCaller
 
     ''' <summary>
+    ''' Liest die config.xml aus dem Ordner des Dienstes und startet für jeden Dll-Eintrag einen eigenen Thread.
+    ''' </summary>
+    ''' <remarks>Kann die config.xml nicht gelesen werden, wirft readingXML und der Start endet.</remarks>
+    Public Sub startDienst()
+        Dim sPfad As String = IO.Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly().Location)
+        Dim oXMLRead As New clsXMLRead(IO.Path.Combine(sPfad, sXMLFile))
+        Dim iAnzahl As Integer = oXMLRead.readingXML()
+
+        oDllElements = oXMLRead.DllElements
+        ReDim oDllCaller(iAnzahl - 1)
+        ReDim oBackgroundThread(iAnzahl - 1)
+
+        For iInd As Integer = 0 To iAnzahl - 1
+            oDllCaller(iInd) = New clsDllCaller(oDllElements(iInd))
+            oBackgroundThread(iInd) = New Thread(AddressOf oDllCaller(iInd).run)
+            oBackgroundThread(iInd).Start()
+        Next
+    End Sub
+
+    ''' <summary>
     ''' Ist der Service einmal gestartet und jemand versucht ihn zu stoppen werden alle Threads nach Ablauf der eingestellten TimeToLive gestoppt.
     ''' </summary>
     ''' <remarks></remarks>
