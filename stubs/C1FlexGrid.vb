@@ -61,14 +61,15 @@ Namespace C1.Win.C1FlexGrid
                 oGitter.Columns.Clear()
                 For Each sZeile As String In value.Split(New Char() {ControlChars.Cr, ControlChars.Lf}, StringSplitOptions.RemoveEmptyEntries)
                     Dim asTeile() As String = sZeile.Split(","c)
+                    Dim sArt As String = asTeile(2).Trim
                     Dim oSpalte As DataGridViewColumn
-                    Select Case asTeile(2).Trim
+                    Select Case sArt
                         Case "Check"
                             oSpalte = New DataGridViewCheckBoxColumn
                         Case "Button"
                             oSpalte = New DataGridViewButtonColumn With {.Text = asTeile(1), .UseColumnTextForButtonValue = True}
                         Case Else
-                            oSpalte = New DataGridViewTextBoxColumn With {.ReadOnly = True, .Visible = asTeile(2).Trim <> "Hidden"}
+                            oSpalte = New DataGridViewTextBoxColumn With {.ReadOnly = True, .Visible = sArt <> "Hidden"}
                     End Select
                     oSpalte.Name = asTeile(0).Trim
                     oSpalte.HeaderText = asTeile(1)
