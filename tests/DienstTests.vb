@@ -15,11 +15,18 @@ Public Class DienstTests
         clsTestDienst.Freigabe.Set()
     End Sub
 
+    ''' <summary>Starts a new service as the service control manager does, through OnStart.</summary>
+    Private Function StarteDienst() As bnNETServerDienst
+        Dim oDienst As New bnNETServerDienst
+        Rufe(oDienst, "OnStart", New Object() {New String() {}})
+        Return oDienst
+    End Function
+
     <Fact>
     Public Sub StartRuftJedesPluginAufEigenemThread()
         SchreibeConfig(TestDll, "A", "B")
 
-        Rufe(New bnNETServerDienst, "OnStart", New Object() {New String() {}})
+        StarteDienst()
 
         Assert.True(Warte(Function() Aufrufe("start").Length = 2))
         Assert.Equal({"A", "B"}, Aufrufe("init").Select(Function(a) a(1)).OrderBy(Function(s) s))
@@ -33,8 +40,7 @@ Public Class DienstTests
     <InlineData("OnShutdown")>
     Public Sub StopBeendetDiePluginsUndBrichtHaengendeAb(ByVal sEreignis As String)
         SchreibeConfig(TestDll, "A", "haengt")
-        Dim oDienst As New bnNETServerDienst
-        Rufe(oDienst, "OnStart", New Object() {New String() {}})
+        Dim oDienst As bnNETServerDienst = StarteDienst()
         Assert.True(Warte(Function() Aufrufe("start").Length = 2))
 
         Rufe(oDienst, sEreignis)
@@ -67,7 +73,7 @@ Public Class DienstTests
     <Fact>
     Public Sub FehlerBeimStartWerdenProtokolliert()
         ' Without config.xml the start ends.
-        Dim ex = Assert.ThrowsAny(Of Exception)(Sub() Rufe(New bnNETServerDienst, "OnStart", New Object() {New String() {}}))
+        Dim ex = Assert.ThrowsAny(Of Exception)(Sub() StarteDienst())
         Assert.Equal("Dienst wird beendet!", ex.Message)
 
         ' A DLL that isn't there and one without an IServiceDll class are logged and skipped; an
@@ -78,7 +84,7 @@ Public Class DienstTests
         oWriter.addElement("Testdienst", TestDll, "", New String() {"wirft", "", ""})
         oWriter.WriteXMLFile()
 
-        Rufe(New bnNETServerDienst, "OnStart", New Object() {New String() {}})
+        StarteDienst()
 
         Assert.True(Warte(Function() Aufrufe("start").Length = 1))
         Assert.Equal("wirft", Aufrufe("start")(0)(1))
