@@ -46,6 +46,8 @@ Public Class DienstTests
         Rufe(oDienst, sEreignis)
 
         Assert.Equal(2, Aufrufe("stop clsDllCaller 15000").Length)
+        ' Abort returns before the aborted thread has logged.
+        Assert.True(Warte(Function() Aufrufe("abgebrochen").Length > 0))
         Assert.Equal({"haengt"}, Aufrufe("abgebrochen").Select(Function(a) a(1)))
         Assert.Contains("Dienst wurde beendet!", Protokoll())
     End Sub
