@@ -42,6 +42,8 @@ Public Class DienstTests
         SchreibeConfig(TestDll, "A", "haengt")
         Dim oDienst As bnNETServerDienst = StarteDienst()
         Assert.True(Warte(Function() Aufrufe("start").Length = 2))
+        ' The service control manager calls OnShutdown only on a service that can shut down.
+        If sEreignis = "OnShutdown" Then Assert.True(oDienst.CanShutdown)
 
         Rufe(oDienst, sEreignis)
 

@@ -25,6 +25,7 @@ Partial Class bnNETServerDienst
         '
         'bnNETServerDienst
         '
+        Me.CanShutdown = True
         Me.ServiceName = "bnNETService"
 
     End Sub
