@@ -77,10 +77,10 @@ Public Class clsDllCaller
 
             ' The argument array is sized to init's own parameter count. Only the first slot gets
             ' a value, the first configured parameter, and the rest stay Nothing. Example: init(a,
-            ' b) receives Params(0) and Nothing.
+            ' b) receives Params(0) and Nothing; an init without parameters receives none.
             Dim arParams(oMethod.GetParameters.Length - 1) As Object
 
-            arParams(0) = oDll.Params(0)
+            If arParams.Length > 0 Then arParams(0) = oDll.Params(0)
             oMethod.Invoke(oInstance, arParams)
         Catch ex As Exception
             clsEventLogger.logEvent(ex, "Initialisieren der Programmbibliothek: " & oDll.dllName & vbCrLf & New String("-", 15) & vbCrLf, "bnNETServer")

@@ -97,6 +97,8 @@ Public Class clsXMLRead
             ' exception.
             Throw New Exception("Dienst wird beendet!")
         Finally
+            ' Closed on the error path too, so the file is not left open.
+            xmlreader.Close()
             xmlreader = Nothing
         End Try
 

@@ -97,6 +97,9 @@ Public Class clsXMLWriter
 
         Catch ex As Exception
             Throw ex
+        Finally
+            ' Closed on the error path too, so the file is not left open.
+            If xmlWriter IsNot Nothing Then xmlWriter.Close()
         End Try
         Return True
 
