@@ -106,6 +106,8 @@ Public Class KonfiguratorTests
         Dim sProbing As String = "<probing privatePath=""bin;" & Path.GetFileName(Ordner).ToLower & """/>"
         SchreibeConfig(PluginPfad, "x")
         Oeffne()
+        ' The service's config file is the one in the program folder, whatever the working folder.
+        Environment.CurrentDirectory = Path.GetTempPath()
 
         Assert.Equal({"bnNETSrvConfig: Die Konfigurations-Datei wurde erfolgreich erstellt"}, Meldungen(AddressOf oForm.btnSave.PerformClick))
 
@@ -115,6 +117,11 @@ Public Class KonfiguratorTests
         Assert.Equal({"Testdienst", PluginPfad, "Dienst der Tests"}, {oElement.dllName, oElement.Path, oElement.Description})
         Assert.Equal({"x", "", ""}, oElement.Params)
         Assert.Contains(sProbing, File.ReadAllText(sAppConfig))
+
+        ' A config file without a probing element is reported and kept.
+        File.WriteAllText(sAppConfig, "<configuration/>")
+        Assert.StartsWith("Fehler beim Anpassen der App.Config: ", Meldungen(AddressOf oForm.btnSave.PerformClick).Last)
+        Assert.Equal("<configuration/>", File.ReadAllText(sAppConfig))
 
         File.Delete(sAppConfig)
         Meldungen(AddressOf oForm.btnSave.PerformClick)

@@ -6,6 +6,7 @@ Partial Public Class frmServerKonfigurator
 
     Dim sDLLPfad As String
     Dim arDLLs As New ArrayList
+    Dim sAppConfig As String = Path.Combine(My.Application.Info.DirectoryPath, "bnNETServerDienst.exe.config")
 
     Private Sub frmServerKonfigurator_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
         ' Positionierung der Schaltflächen
@@ -33,7 +34,8 @@ Partial Public Class frmServerKonfigurator
     Private Sub btnServiceStop_Click(sender As System.Object, e As System.EventArgs) Handles btnServiceStop.Click
         Try
             ServiceController.Stop()
-        Catch
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "Fehler beim Stoppen des Dienstes")
         End Try
         checkServiceStat()
     End Sub
@@ -41,7 +43,8 @@ Partial Public Class frmServerKonfigurator
     Private Sub btnServiceStart_Click(sender As System.Object, e As System.EventArgs) Handles btnServiceStart.Click
         Try
             ServiceController.Start()
-        Catch
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "Fehler beim Starten des Dienstes")
         End Try
         checkServiceStat()
     End Sub
@@ -164,7 +167,8 @@ Partial Public Class frmServerKonfigurator
                     End If
 
                 Catch ex As Exception
-
+                    ' A row added for this DLL without its id is removed again.
+                    If C1FlexGrid1.Rows.Count > 1 AndAlso C1FlexGrid1.Rows(C1FlexGrid1.Rows.Count - 1).Item("id") Is Nothing Then C1FlexGrid1.RemoveItem()
                 End Try
             Next
         Catch ex As System.BadImageFormatException
@@ -360,10 +364,13 @@ Partial Public Class frmServerKonfigurator
     End Sub
 
     Private Sub ErstelleAppConfig(listeFürBinPfade As List(Of String))
-        ' These are relative paths, resolved against the current working directory rather than the
-        ' program folder.
-        If File.Exists("bnNETServerDienst.exe.config") Then
-            EditiereAppConfig(listeFürBinPfade)
+        ' The service's config file lies in the program folder, beside the service and config.xml.
+        If File.Exists(sAppConfig) Then
+            Try
+                EditiereAppConfig(listeFürBinPfade)
+            Catch ex As Exception
+                MessageBox.Show(ex.Message, "Fehler beim Anpassen der App.Config")
+            End Try
         Else
             ErzeugeNeueAppConfig(listeFürBinPfade)
         End If
@@ -375,17 +382,16 @@ Partial Public Class frmServerKonfigurator
             ' literal braces in it must be doubled.
             Dim strBuilder As String = String.Format(My.Resources.AppConfig, SerialisierBinPfade(listeFürBinPfade))
 
-            My.Computer.FileSystem.WriteAllText("bnNETServerDienst.exe.config", strBuilder, False)
+            My.Computer.FileSystem.WriteAllText(sAppConfig, strBuilder, False)
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Fehler beim Erzeugen der App.Config")
         End Try
     End Sub
 
     Private Sub EditiereAppConfig(listeFürBinPfade As List(Of String))
-        Dim strAppConfig As String = File.ReadAllText("bnNETServerDienst.exe.config")
+        Dim strAppConfig As String = File.ReadAllText(sAppConfig)
         ' The text before the first "<probing" is kept unchanged. The file must contain a probing
-        ' element, or IndexOf returns -1 and Substring throws; this method has no Try, so the
-        ' exception reaches btnSave_Click.
+        ' element, or IndexOf returns -1 and Substring throws into the Catch in ErstelleAppConfig.
         Dim begInsert As String = strAppConfig.Substring(0, strAppConfig.IndexOf("<probing"))
         Dim strBuilder As String
         Dim endInsert As String = strAppConfig.Substring(strAppConfig.IndexOf("<probing"))
@@ -397,10 +403,11 @@ Partial Public Class frmServerKonfigurator
 
         strBuilder = begInsert & strProbingPaths & endInsert
 
-        ' The old file is deleted before the rewrite, so a failed write leaves no config file at
-        ' all.
-        File.Delete("bnNETServerDienst.exe.config")
-        System.IO.File.WriteAllText("bnNETServerDienst.exe.config", strBuilder)
+        ' The new text is written beside the old file first, so a failed write keeps the old
+        ' config file.
+        System.IO.File.WriteAllText(sAppConfig & ".neu", strBuilder)
+        File.Delete(sAppConfig)
+        File.Move(sAppConfig & ".neu", sAppConfig)
     End Sub
 
     Private Shared Function SerialisierBinPfade(listeFürBinPfade As List(Of String)) As Object
