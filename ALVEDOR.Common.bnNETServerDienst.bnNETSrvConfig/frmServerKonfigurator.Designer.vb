@@ -24,7 +24,7 @@ Imports ALVEDOR.Common.Controls.bnNETControls
     Private Sub InitializeComponent()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmServerKonfigurator))
         Me.ServiceController = New System.ServiceProcess.ServiceController()
-        Me.obnNETSpinnigProcess = New ALVEDOR.Common.Controls.bnNETControls.bnNETSpinningProgress()
+        Me.obnNETSpinningProgress = New ALVEDOR.Common.Controls.bnNETControls.bnNETSpinningProgress()
         Me.oFolderBrowserDialog = New System.Windows.Forms.FolderBrowserDialog()
         Me.C1FlexGrid1 = New C1.Win.C1FlexGrid.C1FlexGrid()
         Me.oPictureBox_Links = New System.Windows.Forms.PictureBox()
@@ -53,14 +53,14 @@ Imports ALVEDOR.Common.Controls.bnNETControls
         '
         Me.ServiceController.ServiceName = "bnNETServerDienst"
         '
-        'obnNETSpinnigProcess
+        'obnNETSpinningProgress
         '
-        Me.obnNETSpinnigProcess.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.obnNETSpinnigProcess.Location = New System.Drawing.Point(712, 60)
-        Me.obnNETSpinnigProcess.Name = "obnNETSpinnigProcess"
-        Me.obnNETSpinnigProcess.Size = New System.Drawing.Size(46, 52)
-        Me.obnNETSpinnigProcess.TabIndex = 10
-        Me.obnNETSpinnigProcess.TransistionSegment = 3
+        Me.obnNETSpinningProgress.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.obnNETSpinningProgress.Location = New System.Drawing.Point(712, 60)
+        Me.obnNETSpinningProgress.Name = "obnNETSpinningProgress"
+        Me.obnNETSpinningProgress.Size = New System.Drawing.Size(46, 52)
+        Me.obnNETSpinningProgress.TabIndex = 10
+        Me.obnNETSpinningProgress.TransistionSegment = 3
         '
         'oFolderBrowserDialog
         '
@@ -293,13 +293,13 @@ Imports ALVEDOR.Common.Controls.bnNETControls
         Me.Controls.Add(Me.btnSave)
         Me.Controls.Add(Me.btnClose)
         Me.Controls.Add(Me.oPictureBox_mitte)
-        Me.Controls.Add(Me.obnNETSpinnigProcess)
+        Me.Controls.Add(Me.obnNETSpinningProgress)
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
         Me.MinimumSize = New System.Drawing.Size(800, 600)
         Me.Name = "frmServerKonfigurator"
         Me.bnShowInfoPanel = True
         Me.Text = "Konfigurator für bnNETServerDienst"
-        Me.Controls.SetChildIndex(Me.obnNETSpinnigProcess, 0)
+        Me.Controls.SetChildIndex(Me.obnNETSpinningProgress, 0)
         Me.Controls.SetChildIndex(Me.oPictureBox_mitte, 0)
         Me.Controls.SetChildIndex(Me.btnClose, 0)
         Me.Controls.SetChildIndex(Me.btnSave, 0)
@@ -329,7 +329,7 @@ Imports ALVEDOR.Common.Controls.bnNETControls
     Friend WithEvents btnSave As ALVEDOR.Basics.Controls.bnNETButton.clsBnNETButton
     Friend WithEvents btnServiceStart As ALVEDOR.Basics.Controls.bnNETButton.clsBnNETButton
     Friend WithEvents btnServiceStop As ALVEDOR.Basics.Controls.bnNETButton.clsBnNETButton
-    Friend WithEvents obnNETSpinnigProcess As bnNETSpinningProgress
+    Friend WithEvents obnNETSpinningProgress As bnNETSpinningProgress
     Friend WithEvents oFolderBrowserDialog As System.Windows.Forms.FolderBrowserDialog
     Friend WithEvents C1FlexGrid1 As C1.Win.C1FlexGrid.C1FlexGrid
     Friend WithEvents lblPfad As System.Windows.Forms.Label

@@ -60,16 +60,16 @@ Partial Public Class frmServerKonfigurator
             ' case as "not installed".
             If ServiceController.Status = ServiceProcess.ServiceControllerStatus.Running Or
                 ServiceController.Status = ServiceProcess.ServiceControllerStatus.StartPending Then
-                obnNETSpinnigProcess.TransistionSegmentColour = Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(129, Byte), Integer), CType(CType(242, Byte), Integer), CType(CType(121, Byte), Integer))
-                obnNETSpinnigProcess.InactiveSegmentColour = Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(218, Byte), Integer), CType(CType(218, Byte), Integer), CType(CType(218, Byte), Integer))
-                obnNETSpinnigProcess.ActiveSegmentColour = Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(35, Byte), Integer), CType(CType(146, Byte), Integer), CType(CType(33, Byte), Integer))
-                obnNETSpinnigProcess.Refresh()
+                obnNETSpinningProgress.TransistionSegmentColour = Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(129, Byte), Integer), CType(CType(242, Byte), Integer), CType(CType(121, Byte), Integer))
+                obnNETSpinningProgress.InactiveSegmentColour = Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(218, Byte), Integer), CType(CType(218, Byte), Integer), CType(CType(218, Byte), Integer))
+                obnNETSpinningProgress.ActiveSegmentColour = Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(35, Byte), Integer), CType(CType(146, Byte), Integer), CType(CType(33, Byte), Integer))
+                obnNETSpinningProgress.Refresh()
                 lblServiceStat.Text = "Dienst(e) gestartet"
             Else
-                obnNETSpinnigProcess.TransistionSegmentColour = Color.DarkRed
-                obnNETSpinnigProcess.InactiveSegmentColour = Color.DarkRed
-                obnNETSpinnigProcess.ActiveSegmentColour = Color.DarkRed
-                obnNETSpinnigProcess.Refresh()
+                obnNETSpinningProgress.TransistionSegmentColour = Color.DarkRed
+                obnNETSpinningProgress.InactiveSegmentColour = Color.DarkRed
+                obnNETSpinningProgress.ActiveSegmentColour = Color.DarkRed
+                obnNETSpinningProgress.Refresh()
                 lblServiceStat.Text = "Dienst(e) gestoppt"
             End If
         Catch ex As Exception
@@ -81,17 +81,17 @@ Partial Public Class frmServerKonfigurator
 
     End Sub
 
-    Private Sub obnNETSpinnigProcess_MouseHover(sender As System.Object, e As System.EventArgs) Handles obnNETSpinnigProcess.MouseHover
+    Private Sub obnNETSpinningProgress_MouseHover(sender As System.Object, e As System.EventArgs) Handles obnNETSpinningProgress.MouseHover
         ' DarkRed is set only in the stopped branch, so the colour serves as the running or
         ' stopped flag here.
-        If obnNETSpinnigProcess.TransistionSegmentColour = Color.DarkRed Then
+        If obnNETSpinningProgress.TransistionSegmentColour = Color.DarkRed Then
             lblStatus.Text = "Der Dienst 'bnNETServer' ist angehalten..."
         Else
             lblStatus.Text = "Der Dienst 'bnNETServer' läuft..."
         End If
     End Sub
 
-    Private Sub oPictureBox_stopped_MouseLeave(sender As System.Object, e As System.EventArgs) Handles obnNETSpinnigProcess.MouseLeave
+    Private Sub obnNETSpinningProgress_MouseLeave(sender As System.Object, e As System.EventArgs) Handles obnNETSpinningProgress.MouseLeave
         lblStatus.Text = ""
     End Sub
 

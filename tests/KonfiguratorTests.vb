@@ -37,7 +37,7 @@ Public Class KonfiguratorTests
 
         Assert.Equal(Ordner & "\", oForm.lblPfadDlls.Text)
         Assert.Equal("Dienst(e) gestoppt", oForm.lblServiceStat.Text)
-        Assert.Equal(Color.DarkRed, oForm.obnNETSpinnigProcess.ActiveSegmentColour)
+        Assert.Equal(Color.DarkRed, oForm.obnNETSpinningProgress.ActiveSegmentColour)
         Assert.Equal(2, oForm.C1FlexGrid1.Rows.Count)
         Assert.Equal({"Testdienst", "Dienst der Tests", True}, {oForm.C1FlexGrid1(1, "Name"), oForm.C1FlexGrid1(1, "Desc"), oForm.C1FlexGrid1(1, "doStart")})
     End Sub
@@ -46,9 +46,9 @@ Public Class KonfiguratorTests
     Public Sub StatuszeileZeigtInfoTexte()
         Oeffne()
 
-        Rufe(oForm.obnNETSpinnigProcess, "OnMouseHover", EventArgs.Empty)
+        Rufe(oForm.obnNETSpinningProgress, "OnMouseHover", EventArgs.Empty)
         Assert.Equal("Der Dienst 'bnNETServer' ist angehalten...", oForm.lblStatus.Text)
-        Rufe(oForm.obnNETSpinnigProcess, "OnMouseLeave", EventArgs.Empty)
+        Rufe(oForm.obnNETSpinningProgress, "OnMouseLeave", EventArgs.Empty)
         Assert.Equal("", oForm.lblStatus.Text)
 
         For Each oTest In {Tuple.Create(oForm.btnServiceStart, "Den Dienst 'bnNETServer' starten"),
@@ -72,7 +72,7 @@ Public Class KonfiguratorTests
         Assert.Equal("Dienst(e) gestartet", oForm.lblServiceStat.Text)
         Assert.True(Warte(Function() Aufrufe("start").Any(Function(a) a(2) <> Process.GetCurrentProcess.Id.ToString)))
         Assert.True(Warte(Function() File.Exists(sLock)))
-        Rufe(oForm.obnNETSpinnigProcess, "OnMouseHover", EventArgs.Empty)
+        Rufe(oForm.obnNETSpinningProgress, "OnMouseHover", EventArgs.Empty)
         Assert.Equal("Der Dienst 'bnNETServer' läuft...", oForm.lblStatus.Text)
 
         oForm.btnServiceStop.PerformClick()
