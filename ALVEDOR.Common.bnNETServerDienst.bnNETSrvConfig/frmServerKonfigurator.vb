@@ -60,9 +60,9 @@ Partial Public Class frmServerKonfigurator
             ' case as "not installed".
             If ServiceController.Status = ServiceProcess.ServiceControllerStatus.Running Or
                 ServiceController.Status = ServiceProcess.ServiceControllerStatus.StartPending Then
-                obnNETSpinningProgress.TransistionSegmentColour = Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(129, Byte), Integer), CType(CType(242, Byte), Integer), CType(CType(121, Byte), Integer))
-                obnNETSpinningProgress.InactiveSegmentColour = Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(218, Byte), Integer), CType(CType(218, Byte), Integer), CType(CType(218, Byte), Integer))
-                obnNETSpinningProgress.ActiveSegmentColour = Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(35, Byte), Integer), CType(CType(146, Byte), Integer), CType(CType(33, Byte), Integer))
+                obnNETSpinningProgress.TransistionSegmentColour = Color.FromArgb(255, 129, 242, 121)
+                obnNETSpinningProgress.InactiveSegmentColour = Color.FromArgb(255, 218, 218, 218)
+                obnNETSpinningProgress.ActiveSegmentColour = Color.FromArgb(255, 35, 146, 33)
                 obnNETSpinningProgress.Refresh()
                 lblServiceStat.Text = "Dienst(e) gestartet"
             Else
