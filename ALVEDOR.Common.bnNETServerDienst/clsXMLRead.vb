@@ -89,8 +89,6 @@ Public Class clsXMLRead
 
             Next
 
-            xmlreader.Close()
-
         Catch ex As Exception
             bnNETServiceBasis.clsEventLogger.logEvent(ex, "bnNETServer")
             ' The original error goes only to the event log. Callers see just this generic

@@ -62,7 +62,7 @@ Public Class clsXMLWriter
     ''' This returns True on success or throws. It never returns False.
     ''' </summary>
     Public Function WriteXMLFile() As Boolean
-        Dim xmlWriter As XmlWriter
+        Dim xmlWriter As XmlWriter = Nothing
 
         Try
 
@@ -92,8 +92,6 @@ Public Class clsXMLWriter
 
             xmlWriter.WriteEndElement()
             xmlWriter.WriteEndDocument()
-
-            xmlWriter.Close()
 
         Catch ex As Exception
             Throw ex
