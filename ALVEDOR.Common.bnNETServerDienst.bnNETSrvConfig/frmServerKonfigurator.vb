@@ -185,7 +185,7 @@ Partial Public Class frmServerKonfigurator
     Private Sub checkXMLFile()
         Dim sPath As String = My.Application.Info.DirectoryPath
         Dim xmlCfg As clsXMLRead
-        Dim kNum As Integer
+        Dim iAnzahl As Integer
         Dim addConfigs As clsDllElement()
 
         If Not sPath.EndsWith("\") Then sPath = sPath & "\"
@@ -193,11 +193,11 @@ Partial Public Class frmServerKonfigurator
 
         Try
             xmlCfg = New clsXMLRead(sPath)
-            kNum = xmlCfg.readingXML()
+            iAnzahl = xmlCfg.readingXML()
 
             addConfigs = xmlCfg.DllElements
 
-            For i As Integer = 0 To kNum - 1
+            For i As Integer = 0 To iAnzahl - 1
                 For r As Integer = 1 To C1FlexGrid1.Rows.Count - 1
                     Dim dllEl As clsDllElement
                     dllEl = CType(arDLLs(C1FlexGrid1.Rows(r).Item("id")), clsDllElement)
@@ -410,7 +410,7 @@ Partial Public Class frmServerKonfigurator
         File.Move(sAppConfig & ".neu", sAppConfig)
     End Sub
 
-    Private Shared Function SerialisierBinPfade(listeFürBinPfade As List(Of String)) As Object
+    Private Shared Function SerialisierBinPfade(listeFürBinPfade As List(Of String)) As String
 
         Dim strBuilder As String = String.Empty
 
